@@ -1,0 +1,27 @@
+-- Made-up customers for the site; the build turns this file into the SQLite file Nwind.mdb.
+CREATE TABLE Customers (CustomerID TEXT PRIMARY KEY, CompanyName TEXT, CompanyKana TEXT, ContactName TEXT, ContactTitle TEXT, Phone TEXT, Ken TEXT);
+INSERT INTO Customers VALUES ('ELTSU', 'Tsuki Electric', 'TSUKI ELECTRIC', 'Yumi Kobayashi', 'Sales Agent', '043-448-6737', 'Hokkaido');
+INSERT INTO Customers VALUES ('SHKUM', 'Kumo Shoji', 'KUMO SHOJI', 'Aiko Sato', 'Accountant', '078-286-5304', 'Aichi');
+INSERT INTO Customers VALUES ('FOUMI', 'Umi Foods', 'UMI FOODS', 'Nana Ito', 'Sales Agent', '012-220-9387', 'Fukuoka');
+INSERT INTO Customers VALUES ('BOHAN', 'Hana Books', 'HANA BOOKS', 'Nana Kato', 'Accountant', '011-960-2533', 'Aichi');
+INSERT INTO Customers VALUES ('FOIWA', 'Iwa Foods', 'IWA FOODS', 'Shota Tanaka', 'Sales Manager', '013-280-3478', 'Osaka');
+INSERT INTO Customers VALUES ('ELHOS', 'Hoshi Electric', 'HOSHI ELECTRIC', 'Daiki Yamamoto', 'Buyer', '062-699-8424', 'Aichi');
+INSERT INTO Customers VALUES ('BOSAK', 'Sakura Books', 'SAKURA BOOKS', 'Rina Yamamoto', 'Owner', '031-147-3181', 'Aichi');
+INSERT INTO Customers VALUES ('TRMOR', 'Mori Trading', 'MORI TRADING', 'Rina Ito', 'Sales Agent', '066-996-6627', 'Kyoto');
+INSERT INTO Customers VALUES ('BOMAT', 'Matsu Books', 'MATSU BOOKS', 'Nana Suzuki', 'Sales Manager', '060-511-5552', 'Osaka');
+INSERT INTO Customers VALUES ('TRAOB', 'Aoba Trading', 'AOBA TRADING', 'Emi Takahashi', 'Accountant', '086-149-2186', 'Hokkaido');
+INSERT INTO Customers VALUES ('BOKAZ', 'Kaze Books', 'KAZE BOOKS', 'Hiro Tanaka', 'Sales Manager', '092-898-4999', 'Tokyo');
+INSERT INTO Customers VALUES ('TRMID', 'Midori Trading', 'MIDORI TRADING', 'Shota Takahashi', 'Sales Agent', '018-684-6054', 'Hokkaido');
+INSERT INTO Customers VALUES ('ELTAK', 'Take Electric', 'TAKE ELECTRIC', 'Aiko Ito', 'Sales Manager', '097-353-7519', 'Fukuoka');
+INSERT INTO Customers VALUES ('FOYUK', 'Yuki Foods', 'YUKI FOODS', 'Rina Nakamura', 'Buyer', '094-495-6685', 'Tokyo');
+INSERT INTO Customers VALUES ('SHASA', 'Asahi Shoji', 'ASAHI SHOJI', 'Yumi Kobayashi', 'Owner', '075-161-4374', 'Fukuoka');
+INSERT INTO Customers VALUES ('SHISH', 'Ishi Shoji', 'ISHI SHOJI', 'Nana Watanabe', 'Sales Manager', '081-219-9088', 'Tokyo');
+INSERT INTO Customers VALUES ('SHMIN', 'Minami Shoji', 'MINAMI SHOJI', 'Yumi Yamamoto', 'Accountant', '011-346-2486', 'Hokkaido');
+INSERT INTO Customers VALUES ('FOYAM', 'Yamato Foods', 'YAMATO FOODS', 'Taro Suzuki', 'Sales Agent', '076-754-4078', 'Aichi');
+INSERT INTO Customers VALUES ('FOKIT', 'Kita Foods', 'KITA FOODS', 'Yumi Watanabe', 'Sales Agent', '010-619-4517', 'Tokyo');
+INSERT INTO Customers VALUES ('ELTAN', 'Tani Electric', 'TANI ELECTRIC', 'Kenji Takahashi', 'Accountant', '071-478-6220', 'Osaka');
+INSERT INTO Customers VALUES ('TRNAM', 'Nami Trading', 'NAMI TRADING', 'Shota Kobayashi', 'Buyer', '093-525-6878', 'Kyoto');
+INSERT INTO Customers VALUES ('TRKAW', 'Kawa Trading', 'KAWA TRADING', 'Nana Suzuki', 'Owner', '096-818-6072', 'Kyoto');
+INSERT INTO Customers VALUES ('ELHIK', 'Hikari Electric', 'HIKARI ELECTRIC', 'Shota Sato', 'Sales Agent', '018-328-2013', 'Hokkaido');
+INSERT INTO Customers VALUES ('BOSHI', 'Shima Books', 'SHIMA BOOKS', 'Daiki Kato', 'Owner', '061-991-7428', 'Fukuoka');
+INSERT INTO Customers VALUES ('SHSOR', 'Sora Shoji', 'SORA SHOJI', 'Taro Watanabe', 'Sales Manager', '065-531-1642', 'Kyoto');
