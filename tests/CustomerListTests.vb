@@ -12,12 +12,10 @@ Public Class CustomerListTests
         Assert.Matches("value=""25""[^>]*name=""txtRows""", b.Html)
         Dim stored As List(Of String) = Ids(b)
         b.Post("txtMessage", "Ken DESC, Phone", "btnRefresh", "Refresh")
-        Dim rows As New List(Of String)
-        For i As Integer = 0 To 24
-            rows.Add(b.Column("dgrdCustomers", 7)(i) & vbTab & b.Column("dgrdCustomers", 6)(i))
-        Next
-        Dim expected As New List(Of String)(rows)
-        expected.Sort(Function(x, y) If(String.CompareOrdinal(x.Split(vbTab(0))(0), y.Split(vbTab(0))(0)) <> 0, -String.CompareOrdinal(x.Split(vbTab(0))(0), y.Split(vbTab(0))(0)), String.CompareOrdinal(x, y)))
+        Dim kens As List(Of String) = b.Column("dgrdCustomers", 7)
+        Dim phones As List(Of String) = b.Column("dgrdCustomers", 6)
+        Dim rows As List(Of String) = kens.Select(Function(ken, i) ken & vbTab & phones(i)).ToList()
+        Dim expected As List(Of String) = rows.OrderByDescending(Function(row) row.Split(vbTab(0))(0), StringComparer.Ordinal).ThenBy(Function(row) row, StringComparer.Ordinal).ToList()
         Assert.Equal(expected, rows)
         b.Post("txtMessage", "", "btnRefresh", "Refresh")
         Assert.Equal(stored, Ids(b))

@@ -71,11 +71,14 @@ Public Class Browser
         Return Post("__EVENTTARGET", Regex.Match(Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;&#39;\)"">" & header & "[<]").Groups(1).Value)
     End Function
 
+    Function Table(ByVal grid As String) As String
+        Return Regex.Match(Html, "id=""" & grid & """.*?</table>", RegexOptions.Singleline).Value
+    End Function
+
     ' The cells of one column of a grid, header row left out.
     Public Function Column(ByVal grid As String, ByVal index As Integer) As List(Of String)
-        Dim table As String = Regex.Match(Html, "id=""" & grid & """.*?</table>", RegexOptions.Singleline).Value
         Dim cells As New List(Of String)
-        For Each row As Match In Regex.Matches(table, "<tr.*?</tr>", RegexOptions.Singleline)
+        For Each row As Match In Regex.Matches(Table(grid), "<tr.*?</tr>", RegexOptions.Singleline)
             cells.Add(Regex.Replace(Regex.Matches(row.Value, "<td>(.*?)</td>", RegexOptions.Singleline)(index).Groups(1).Value, "<[^>]*>", ""))
         Next
         cells.RemoveAt(0)
@@ -84,8 +87,7 @@ Public Class Browser
 
     ' The header cell of a grid column as rendered, with its arrow if any.
     Public Function Header(ByVal grid As String, ByVal index As Integer) As String
-        Dim table As String = Regex.Match(Html, "id=""" & grid & """.*?</table>", RegexOptions.Singleline).Value
-        Return Regex.Replace(Regex.Matches(table, "<td>(.*?)</td>")(index).Groups(1).Value, "<[^>]*>", "")
+        Return Regex.Replace(Regex.Matches(Table(grid), "<td>(.*?)</td>")(index).Groups(1).Value, "<[^>]*>", "")
     End Function
 
     Public Shared Function Sorted(ByVal cells As List(Of String), Optional ByVal descending As Boolean = False) As List(Of String)
