@@ -42,14 +42,13 @@ Public Class Browser
     Dim mPage As String
     Public Html As String
 
-    Public Function Open(ByVal page As String) As String
+    Public Sub Open(ByVal page As String)
         mPage = page
         Html = mClient.GetStringAsync(Site.Root & page).Result
-        Return Html
-    End Function
+    End Sub
 
     ' Posts the page's hidden fields with the given name/value pairs.
-    Public Function Post(ByVal ParamArray fields() As String) As String
+    Public Sub Post(ByVal ParamArray fields() As String)
         Dim form As New List(Of KeyValuePair(Of String, String))
         For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
             If m.Groups(1).Value <> "__EVENTTARGET" Then form.Add(New KeyValuePair(Of String, String)(m.Groups(1).Value, Net.WebUtility.HtmlDecode(m.Groups(2).Value)))
@@ -58,18 +57,17 @@ Public Class Browser
             form.Add(New KeyValuePair(Of String, String)(fields(i), fields(i + 1)))
         Next
         Html = mClient.PostAsync(Site.Root & mPage, New FormUrlEncodedContent(form)).Result.Content.ReadAsStringAsync().Result
-        Return Html
-    End Function
+    End Sub
 
     ' Clicks a link or row whose postback target starts the way given.
-    Public Function Click(ByVal target As String) As String
-        Return Post("__EVENTTARGET", Regex.Match(Html, "__doPostBack\(&#39;(" & Regex.Escape(target) & "[^&]*)&#39;").Groups(1).Value)
-    End Function
+    Public Sub Click(ByVal target As String)
+        Post("__EVENTTARGET", Regex.Match(Html, "__doPostBack\(&#39;(" & Regex.Escape(target) & "[^&]*)&#39;").Groups(1).Value)
+    End Sub
 
     ' Clicks the header link of a grid column.
-    Public Function SortBy(ByVal header As String) As String
-        Return Post("__EVENTTARGET", Regex.Match(Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;&#39;\)"">" & header & "[<]").Groups(1).Value)
-    End Function
+    Public Sub SortBy(ByVal header As String)
+        Post("__EVENTTARGET", Regex.Match(Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;&#39;\)"">" & header & "[<]").Groups(1).Value)
+    End Sub
 
     Function Table(ByVal grid As String) As String
         Return Regex.Match(Html, "id=""" & grid & """.*?</table>", RegexOptions.Singleline).Value
