@@ -183,7 +183,8 @@ Public Class CustomerGridPage
     End Function
 
     ''' <summary>
-    ''' Fill opens the closed connection and closes it again when it finishes.
+    ''' Fill opens the closed connection and closes it again when it finishes. Returns Nothing if
+    ''' Fill fails, e.g. on a sort column that does not exist.
     ''' </summary>
     Function CreateDataSet(ByVal strSQL As String) As DataSet
         Dim strConn As String = String.Format _
@@ -197,7 +198,11 @@ Public Class CustomerGridPage
 
         'Create an instance.
         ds = New DataSet
-        adoDataAdapter.Fill(ds)
+        Try
+            adoDataAdapter.Fill(ds)
+        Catch e As Exception
+            Return Nothing
+        End Try
 
         Return ds
     End Function

@@ -30,7 +30,7 @@ Public Class dg2Tips
     ''' </summary>
     Const mconCacheKey As String = "CustomerDataView"
     ''' <summary>
-    ''' This holds the cached view for the current request only.
+    ''' This holds the current request's own view over the cached view's table.
     ''' </summary>
     Dim mdvCustomers As DataView
 
@@ -66,8 +66,8 @@ Public Class dg2Tips
         Dim strSQL As String = "Select * From Customers"
         Dim strSort As String
 
-        ' The same DataView instance is handed to every request that finds it in Cache. Its Sort
-        ' is set again on each bind.
+        ' The same DataView instance is handed to every request that finds it in Cache. Each bind
+        ' sorts a view of its own over its table, so requests do not change each other's order.
         mdvCustomers = Cache(mconCacheKey)
 
         ' The database is queried only when the entry is missing or has been evicted. The indexer
@@ -76,6 +76,7 @@ Public Class dg2Tips
             mdvCustomers = CreateDataView(strSQL)
             Cache(mconCacheKey) = mdvCustomers
         End If
+        mdvCustomers = New DataView(mdvCustomers.Table)
 
         '設定排序欄位
         If SortExpression.Length > 0 Then

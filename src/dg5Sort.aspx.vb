@@ -275,11 +275,17 @@ As OleDbDataReader
 		Dim cmd As New OleDbCommand(strSQL, cn)
 		cn.Open()
 
-		Dim dr As OleDbDataReader = _
-		 cmd.ExecuteReader( _
-		 CommandBehavior.CloseConnection)
+		Try
+			Dim dr As OleDbDataReader = _
+			 cmd.ExecuteReader( _
+			 CommandBehavior.CloseConnection)
 
-		Return dr
+			Return dr
+		Catch
+			' No reader owns the connection yet, so it is closed here.
+			cn.Close()
+			Throw
+		End Try
 	End Function
 	''' <summary>
 	''' Returns Nothing if Fill fails for any reason, so callers must check for Nothing before using

@@ -30,6 +30,9 @@ Public Class CustomerListTests
         b.Post("txtMessage", "Phone; Ken", "btnRefresh", "Refresh")
         Assert.Contains("alert('Invalid Sort Expression", b.Html)
         Assert.Equal(before, Ids(b))
+        b.Post("txtMessage", "Nosuch", "btnRefresh", "Refresh")
+        Assert.Matches("name=""txtRows""(?![^>]*value=""\d)", b.Html)
+        Assert.Equal(before, Ids(b))
     End Sub
 
     <Fact>

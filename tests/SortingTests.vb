@@ -28,4 +28,19 @@ Public Class SortingTests
         Assert.Equal(Browser.Sorted(b.Column("DataGrid1", 1), True), b.Column("DataGrid1", 1))
         Assert.Equal("CompanyName▲", b.Header("DataGrid1", 1))
     End Sub
+
+    <Fact>
+    Public Sub Dg2TipsKeepsEachUsersOrderWhenUsersSortAtOnce()
+        ' Six users at once, two to a column, each sorting the one cached view's data.
+        Threading.Tasks.Parallel.For(0, 6,
+            Sub(user)
+                Dim column As Integer = 1 + user Mod 3
+                For visit As Integer = 1 To 10
+                    Dim b As New Browser()
+                    b.Open("dg2Tips.aspx")
+                    b.SortBy(b.Header("DataGrid1", column))
+                    Assert.Equal(Browser.Sorted(b.Column("DataGrid1", column)), b.Column("DataGrid1", column))
+                Next
+            End Sub)
+    End Sub
 End Class
