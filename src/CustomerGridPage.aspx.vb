@@ -75,12 +75,12 @@ Public Class CustomerGridPage
             Case Else : Exit Sub
         End Select
 
-        Dim objlinkSort As LinkButton
+        Dim objlinkSelect As LinkButton
 
-        objlinkSort = CType(e.Item.FindControl("lbtnSelect"), LinkButton)
+        objlinkSelect = CType(e.Item.FindControl("lbtnSelect"), LinkButton)
 
         ' Clicking anywhere in the row posts back as that row's lbtnSelect link.
-        e.Item.Attributes("onClick") = GetPostBackClientHyperlink(objlinkSort, "")
+        e.Item.Attributes("onClick") = GetPostBackClientHyperlink(objlinkSelect, "")
         e.Item.Style("cursor") = "hand"
     End Sub
 
