@@ -63,10 +63,9 @@ Public Class MyBaseClass : Inherits System.Web.UI.Page
 		Dim fDisableNext As Boolean
 
 		fDisablePrevious = _
-		 CBool(IIf(dg.CurrentPageIndex = 0, True, False))
+		 (dg.CurrentPageIndex = 0)
 		fDisableNext = _
-		 CBool(IIf(dg.CurrentPageIndex = dg.PageCount - 1, _
-		 True, False))
+		 (dg.CurrentPageIndex = dg.PageCount - 1)
 
 		btnFirst.Enabled = _
 		 (Not fDisablePrevious)

@@ -178,8 +178,8 @@ Public Class PagedCustomerGridPage
 
     Public Sub SetButtons(ByVal dg As DataGrid, ByVal btnFirst As System.Web.UI.WebControls.Button, ByVal btnPrev As System.Web.UI.WebControls.Button, ByVal btnNext As System.Web.UI.WebControls.Button, ByVal btnLast As System.Web.UI.WebControls.Button)
         ' With a single page both flags are true, so all four buttons are disabled.
-        Dim blnIsFirstPage As Boolean = IIf(dg.CurrentPageIndex = 0, True, False)
-        Dim blnIsLastPage As Boolean = IIf(dg.CurrentPageIndex = dg.PageCount - 1, True, False)
+        Dim blnIsFirstPage As Boolean = (dg.CurrentPageIndex = 0)
+        Dim blnIsLastPage As Boolean = (dg.CurrentPageIndex = dg.PageCount - 1)
 
         btnFirst.Enabled = Not blnIsFirstPage
         btnPrev.Enabled = Not blnIsFirstPage

@@ -112,9 +112,8 @@ Public Class dg5Sort : Inherits System.Web.UI.Page
 
 	Private Sub dgrdSortOrders_DeleteCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles dgrdSortOrders.DeleteCommand
 		'選択行の ID セルの値を取得する
-		Dim row As DataGridItem = e.Item
 		' Integer.Parse throws if the first cell does not hold the numeric ID.
-		Dim selectedID As Integer = Integer.Parse(row.Cells(0).Text)
+		Dim selectedID As Integer = Integer.Parse(e.Item.Cells(0).Text)
 
 		'指定IDをソートキーにセットした DataView を生成する
 		'（Viewは DataTable とは独立してソートできる）
@@ -158,7 +157,7 @@ Public Class dg5Sort : Inherits System.Web.UI.Page
         Dim dgi As DataGridItem = DirectCast(DirectCast(s, Control).NamingContainer, DataGridItem)
 
         'DataGridItem よりソート順列ID を取得する
-        Dim id As String = CStr(Integer.Parse(dgi.Cells(0).Text))
+        Dim id As Integer = Integer.Parse(dgi.Cells(0).Text)
 
         Dim dropSortOrder As DropDownList = DirectCast(dgi.FindControl("dropSortOrder"), DropDownList)
 
